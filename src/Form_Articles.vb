@@ -190,7 +190,7 @@ Public Class Form_Articles
 
             DataGridView1.Rows.Clear()
             For Each row In t
-
+                DataGridView1.Rows.Add(t.GetVal(1), t.GetVal(2))
 
                 AddText("")
                 ToolStripProgressBar1.Increment(1)

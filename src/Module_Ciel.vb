@@ -916,7 +916,7 @@ Module Module_Ciel
         Next
 
         Dim EnginClient As WGestCom.WgcEngClient
-        Dim PieceTaxe As WGestCom.WgcEngPieceCli
+        Dim PieceTaxe As WGestCom.WgcEngLineCli
 
         EnginClient = AtooNext.Sage50c.Application.Instance.CreateWgcEngClient
 
@@ -961,7 +961,7 @@ Module Module_Ciel
             PieceTableEntete = AtooNext.Sage50c.Application.Instance.CielSoc.OpenTable(97004)
 
             For Each ligne As Object In PieceTableEntete
-                Debug.Print("{0} - {1}", PieceTableEntete.fldClient, PieceTableEntete.fldNum, PieceTableEntete.fl)
+                Debug.Print("{0} - {1}", PieceTableEntete.fldClient, PieceTableEntete.fldNum)
             Next
 
         End If
