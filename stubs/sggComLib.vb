@@ -294,8 +294,9 @@ Namespace sggComLib
         End Function
 
         Friend Function ReadText(row As XElement, id As Integer) As String
+            Dim kind = Field(id)
             Dim raw = Table.Raw(row, id)
-            Return If(raw = "", "", CStr(Typed(Field(id), raw)))
+            Return If(raw = "", "", CStr(Typed(kind, raw)))
         End Function
 
         Friend Sub WriteValue(row As XElement, id As Integer, value As Object)

@@ -13,7 +13,8 @@ Module Sample
 
     ''' <summary>A copy of the sample company that ships beside the program, in a folder of its own.</summary>
     Public Function CopyOfCompany() As String
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "TestCIEL-" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(folder)
         Dim path = IO.Path.Combine(folder, "Demo.sgwgc")
