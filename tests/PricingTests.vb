@@ -2,15 +2,7 @@ Imports AtooNext.Sage50c
 
 ''' <summary>J19 to J21: the public functions of the program's modules.</summary>
 Public Class PricingTests
-    Implements IDisposable
-
-    Public Sub New()
-        OpenCompany()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Application.Instance.CloseDatabase()
-    End Sub
+    Inherits OnOpenCompany
 
     ''' <summary>getTarifArticle, with its two message boxes closed; they show the line's price and
     ''' discount rate.</summary>

@@ -2,27 +2,17 @@ Imports AtooNext.Sage50c
 
 ''' <summary>J5, J6, J10, J11, J13, J14, J15 and J18 on the open sample company.</summary>
 Public Class ReadingJobsTests
-    Implements IDisposable
-
-    Public Sub New()
-        OpenCompany()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Application.Instance.CloseDatabase()
-    End Sub
+    Inherits OnOpenCompany
 
     <Fact>
     Public Sub Liste_Article_fills_the_grid_and_the_details_of_ART0003_and_AR0001()
         Dim form As New Form_Articles
-        form.Show()
-        LetRun(form)
+        Dim text = Filled(form)
         Dim grid = Control(Of DataGridView)(form, "DataGridView1")
         Dim rows = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) $"{r.Cells(0).Value} {r.Cells(1).Value}").ToList
         Assert.Equal({"AR0001 DISTRIBUTEUR CRYSTAL 450ML", "AR0002 RECHARGE SAVON 1L", "ART0003 KIT HYGIENE BUREAU", "ART0008 LOGICIEL SUIVI HYGIENE"}, rows)
         Dim bar = CType(Control(Of StatusStrip)(form, "StatusStrip1").Items("ToolStripProgressBar1"), ToolStripProgressBar)
         Assert.Equal(4, bar.Value)
-        Dim text = Control(Of TextBox)(form, "TextBox1").Text
         Assert.Contains("  Fournisseur = F0002 - Logiciels Démo", text)
         Assert.Contains("Stock Reél Article ART0003  pour le dépôt DEP0001 = 12", text)
         Assert.Contains("NmcGetFieldIdValStr(1) Composant = ART0008", text)
@@ -38,9 +28,7 @@ Public Class ReadingJobsTests
     <Fact>
     Public Sub Liste_Fournisseurs_shows_the_suppliers_and_probes_the_fields_of_ART0008()
         Dim form As New Form_Fournisseurs
-        form.Show()
-        LetRun(form)
-        Dim text = Control(Of TextBox)(form, "TextBox1").Text
+        Dim text = Filled(form)
         Assert.Contains("  Fournisseur = F0001 - Hygiène Pro - 12345678900011", text)
         Assert.Contains("  Fournisseur = F0003 - Emballages Martin - 45678912300033", text)
         Assert.Contains("               PV HT = 89", text)
@@ -97,6 +85,9 @@ Public Class ReadingJobsTests
         Assert.Empty(show("AR0001"))
         Assert.Equal(New Drawing.Size(48, 48), box.Image.Size)
         show("ART0008")
+        Assert.Null(box.Image)
+        show("AR0001")
+        show("INCONNU")
         Assert.Null(box.Image)
         show("AR0001")
         Assert.Equal({"Vous devez spécifier un code article !"}, show(""))

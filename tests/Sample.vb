@@ -47,6 +47,13 @@ Module Sample
         Return output.ToString
     End Function
 
+    ''' <summary>What action prints, once it has run without showing a message box.</summary>
+    Public Function PrintedSilently(action As Action) As String
+        Dim output = ""
+        Assert.Empty(Answered(Sub() output = Printed(action)))
+        Return output
+    End Function
+
     ''' <summary>The texts of the message boxes that action shows, each closed as soon as it shows.</summary>
     Public Function Answered(action As Action) As List(Of String)
         Dim shown As New List(Of String)
@@ -71,12 +78,25 @@ Module Sample
         Return form.Controls.Find(name, True).Single
     End Function
 
-    ''' <summary>Lets the form's own timer fire and run its fill.</summary>
-    Public Sub LetRun(form As Form)
+    ''' <summary>Shows the form, lets its own timer fire and run its fill, and gives its text box.</summary>
+    Public Function Filled(form As Form) As String
+        form.Show()
         Dim until = Now.AddSeconds(3)
         While Now < until
             Windows.Forms.Application.DoEvents()
             Threading.Thread.Sleep(10)
         End While
-    End Sub
+        Return Control(Of TextBox)(form, "TextBox1").Text
+    End Function
 End Module
+
+''' <summary>Tests that run on a fresh copy of the sample company, open from start to end.</summary>
+Public MustInherit Class OnOpenCompany
+    Implements IDisposable
+
+    Protected ReadOnly Path As String = OpenCompany()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        AtooNext.Sage50c.Application.Instance.CloseDatabase()
+    End Sub
+End Class

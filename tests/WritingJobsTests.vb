@@ -3,13 +3,7 @@ Imports AtooNext.Sage50c
 ''' <summary>J7 to J9, J12, J16 and J17: the jobs that write into the open sample company, each
 ''' checked by opening the company file again.</summary>
 Public Class WritingJobsTests
-    Implements IDisposable
-
-    Private ReadOnly Path As String = OpenCompany()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Application.Instance.CloseDatabase()
-    End Sub
+    Inherits OnOpenCompany
 
     Private Shared Function Field(engine As Object, id As Integer) As String
         Dim text As String = ""
@@ -19,8 +13,7 @@ Public Class WritingJobsTests
 
     <Fact>
     Public Sub Creer_Commande_creates_CLI0013_once_and_saves_an_order_for_0002406_each_time()
-        Dim output = ""
-        Assert.Empty(Answered(Sub() output = Printed(AddressOf CreerPieceClient)))
+        Dim output = PrintedSilently(AddressOf CreerPieceClient)
         Assert.Contains("RG0002, 1, Virement, VIR", output)
         Assert.Contains("Field 2 - Spare User 2 = Champ perso 2 ", output)
         Assert.DoesNotContain("Spare User 3", output)
@@ -47,8 +40,7 @@ Public Class WritingJobsTests
 
     <Fact>
     Public Sub Creer_Article_creates_ATSC_GC_2P_then_updates_it()
-        Dim output = ""
-        Assert.Empty(Answered(Sub() output = Printed(AddressOf CreerArticle)))
+        Dim output = PrintedSilently(AddressOf CreerArticle)
         Assert.Contains("Accessoires - AT01", output)
         Assert.Contains("Code article par defaut : AR0005", output)
         Reopen(Path)
