@@ -15,6 +15,7 @@ Public Class CompanyFileTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Main.Close()
         Application.Instance.CloseDatabase()
+        IO.Directory.Delete(IO.Path.GetDirectoryName(Path), True)
     End Sub
 
     Private Function Click(button As String, Optional file As String = Nothing, Optional user As String = User, Optional word As String = Password) As List(Of String)

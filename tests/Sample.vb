@@ -98,5 +98,6 @@ Public MustInherit Class OnOpenCompany
 
     Public Sub Dispose() Implements IDisposable.Dispose
         AtooNext.Sage50c.Application.Instance.CloseDatabase()
+        IO.Directory.Delete(IO.Path.GetDirectoryName(Path), True)
     End Sub
 End Class
