@@ -48,23 +48,22 @@ Namespace AtooNext.Sage50c
         ''' serves one user here.</summary>
         Public Function OpenFile(path As String, user As String, password As String, exclusive As Boolean) As Boolean
             CloseDatabase()
-            Try
-                Societe.Current = Societe.Open(path, user, password)
-                Return True
-            Catch ex As Exception
-                ErrorMessage = ex.Message
-                Return False
-            End Try
+            Societe.Current = Opened(path, user, password)
+            Return IsOpen
         End Function
 
         ''' <summary>Checks that the company opens for this user and password, without keeping it.</summary>
         Public Function TestDatabase(path As String, user As String, password As String) As Boolean
+            Return Opened(path, user, password) IsNot Nothing
+        End Function
+
+        ''' <summary>The company, or Nothing with the reason in ErrorMessage.</summary>
+        Private Function Opened(path As String, user As String, password As String) As Societe
             Try
-                Societe.Open(path, user, password)
-                Return True
+                Return Societe.Open(path, user, password)
             Catch ex As Exception
                 ErrorMessage = ex.Message
-                Return False
+                Return Nothing
             End Try
         End Function
 
