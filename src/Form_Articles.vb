@@ -121,10 +121,10 @@ Public Class Form_Articles
 
         Dim ft As sggComLib.Table
         ft = CielGetTableFournisseur()
+        If ft Is Nothing Then Exit Sub
         AddText("")
         AddText(" Fournisseur Nb= " & ft.NbN)
 
-        If ft Is Nothing Then Exit Sub
         For Each item As Integer In ft
             AddText("  Fournisseur = " & ft.GetVal(1) + " - " + ft.GetVal(2))
         Next

@@ -138,7 +138,7 @@ Module Module_Ciel
             pClient.SetFieldIdValStr(27, "01 00 00 00 02")
 
             ' Onglet adresse de livraison
-            pClient.SetFieldIdValStr(14, "DEMO SOFT")
+            pClient.SetFieldIdValStr(12, "DEMO SOFT")
             pClient.SetFieldIdValStr(14, "Immeuble Exemple")
             pClient.SetFieldIdValStr(15, "5 Avenue Exemple")
             pClient.SetFieldIdValStr(16, "Bureau 404")
@@ -267,9 +267,12 @@ Module Module_Ciel
         cielVerif = AtooNext.Sage50c.Application.Instance.CielApp.CreateVerif()
 
         Try
-            ' bRet becomes True only when Save returns True.
+            ' bRet becomes True only when Save returns True; a False result shows the verification
+            ' messages.
             If pPieceClient.Save(cielVerif) = True Then
                 bRet = True
+            Else
+                cielVerif.Display()
             End If
         Catch ex As Exception
             cielVerif.Display()
@@ -446,9 +449,9 @@ Module Module_Ciel
                                 PrixCalcule = PrixAchat * QteConverti
                                 RemiseConverti = 0
                             ElseIf TypeRemise = "% remise / Px. de vente HT" Then
-                                ' Percentage mode keeps the article's own sale price; the cell's
-                                ' percentage is held in RemiseConverti.
-                                PrixCalcule = CDbl(tarif)
+                                ' Percentage mode takes the cell's percentage off the article's own
+                                ' sale price, e.g. 75 less 20 % = 60.
+                                PrixCalcule = Convert.ToDouble(pArticle.GetVal(32)) * (1 - QteConverti / 100)
                                 RemiseConverti = QteConverti
                             Else
                                 ' Any type other than the two above is handled as a direct amount,

@@ -36,8 +36,10 @@ Module Module_Web
         If Not blTimeOut Then
             Dim ObjReader As New System.IO.StreamReader(nav.DocumentStream, System.Text.Encoding.GetEncoding("UTF-8"))
             sRes = ObjReader.ReadToEnd()
+            ObjReader.Close()
             ObjReader = Nothing
         End If
+        nav.Dispose()
         nav = Nothing
         Return sRes
     End Function

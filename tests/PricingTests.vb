@@ -37,9 +37,10 @@ Public Class PricingTests
     End Sub
 
     <Fact>
-    Public Sub GetTarifArticle_keeps_the_sale_price_for_a_percentage_and_takes_amounts_as_prices()
+    Public Sub GetTarifArticle_takes_a_percentage_off_the_sale_price_and_takes_amounts_as_prices()
         SetAR0001(54, "% remise / Px. de vente HT")
-        Assert.Equal(75, Tarif(20, grid:=1))
+        SetAR0001(53, "Quantité;Grille 1|1;10|10;20")
+        Assert.Equal(60, Tarif(20, grid:=1), 6)
         SetAR0001(54, "Montant")
         SetAR0001(53, "Quantité;Grille 1|1;120|10;110")
         Assert.Equal(110, Tarif(20, grid:=1), 6)
