@@ -1,6 +1,6 @@
 Imports AtooNext.Sage50c
 
-''' <summary>J1 to J4: Form1's company file controls, driven as a user would.</summary>
+''' <summary>Form1's company file controls, driven as a user would.</summary>
 Public Class CompanyFileTests
     Implements IDisposable
 

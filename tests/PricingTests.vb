@@ -1,6 +1,6 @@
 Imports AtooNext.Sage50c
 
-''' <summary>J19 to J21: the public functions of the program's modules.</summary>
+''' <summary>The public functions of the program's modules.</summary>
 Public Class PricingTests
     Inherits OnOpenCompany
 

@@ -1,6 +1,6 @@
 Imports AtooNext.Sage50c
 
-''' <summary>J5, J6, J10, J11, J13, J14, J15 and J18 on the open sample company.</summary>
+''' <summary>The jobs that read the open sample company.</summary>
 Public Class ReadingJobsTests
     Inherits OnOpenCompany
 

@@ -1,6 +1,6 @@
 Imports AtooNext.Sage50c
 
-''' <summary>J7 to J9, J12, J16 and J17: the jobs that write into the open sample company, each
+''' <summary>The jobs that write into the open sample company, each
 ''' checked by opening the company file again.</summary>
 Public Class WritingJobsTests
     Inherits OnOpenCompany
