@@ -2,7 +2,7 @@ Imports AtooNext.Sage50c
 Imports WGestCom
 Public Class Form_Fournisseurs
 
-    Private Sub Form_Articles_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form_Fournisseurs_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         TimerStart.Enabled = True
     End Sub
 
@@ -37,91 +37,91 @@ Public Class Form_Fournisseurs
 
     Private Sub Depots()
 
-        Dim mq As WgcTableDepot = CielGetTableDepots()
+        Dim depot As WgcTableDepot = CielGetTableDepots()
 
         AddText("")
 
-        For Each E As Integer In mq
-            AddText($"              Dépot = {mq.fldCode} - {mq.fldLibelle}")
+        For Each E As Integer In depot
+            AddText($"              Dépot = {depot.fldCode} - {depot.fldLibelle}")
         Next
     End Sub
 
     Private Sub TarifDirect()
-        Dim mq As WgcTableTarifDirect = CielGetTableTarifDirect()
+        Dim tarifD As WgcTableTarifDirect = CielGetTableTarifDirect()
 
         AddText("")
 
-        For Each E As Integer In mq
-            AddText(" Tarif direct = " & mq.fldID & " - " & mq.fldTarif)
+        For Each E As Integer In tarifD
+            AddText(" Tarif direct = " & tarifD.fldID & " - " & tarifD.fldTarif)
         Next
     End Sub
 
     Private Sub TarifFam()
 
 
-        Dim mq As WgcTableTarifFam = CielGetTableTarifFam()
+        Dim tarifF As WgcTableTarifFam = CielGetTableTarifFam()
 
         AddText("")
-        AddText($" Tarif Fam = {mq.NbN}")
+        AddText($" Tarif Fam = {tarifF.NbN}")
 
 
-        For Each E As Integer In mq
-            AddText($" Tarif Fam = {mq.fldFamArt} - {mq.fldLibelle}")
+        For Each E As Integer In tarifF
+            AddText($" Tarif Fam = {tarifF.fldFamArt} - {tarifF.fldLibelle}")
         Next
     End Sub
 
     Private Sub Tarifs()
 
-        Dim mq As WgcTableTpf = CielGetTableTpf()
+        Dim tarifs As WgcTableTpf = CielGetTableTpf()
 
-        Debug.Print(mq.TableName)
-        Debug.Print(mq.TableTitle)
+        Debug.Print(tarifs.TableName)
+        Debug.Print(tarifs.TableTitle)
 
         AddText("")
-        AddText($" Tarifs Nb= {mq.NbN}")
+        AddText($" Tarifs Nb= {tarifs.NbN}")
 
-        For Each E As Integer In mq
-            AddText(" Tarifs = " & mq.fldCode & " - " & mq.fldTaux)
+        For Each E As Integer In tarifs
+            AddText(" Tarifs = " & tarifs.fldCode & " - " & tarifs.fldTaux)
         Next
     End Sub
 
     Private Sub Regions()
-        Dim mq As CamTableCty = CielGetTablePays()
-        For Each E As Integer In mq
-            AddText($" Pays = {mq.fldName} - {mq.fldCcyName}")
+        Dim cty As CamTableCty = CielGetTablePays()
+        For Each E As Integer In cty
+            AddText($" Pays = {cty.fldName} - {cty.fldCcyName}")
         Next
     End Sub
 
     Private Sub FamilleArticle()
 
-        Dim mq As WgcTableFamArt = CielGetTableFamille()
-        Debug.Print(mq.TableName)
-        Debug.Print(mq.TableTitle)
+        Dim fam As WgcTableFamArt = CielGetTableFamille()
+        Debug.Print(fam.TableName)
+        Debug.Print(fam.TableTitle)
 
         AddText("")
-        AddText($" Famille Nb= {mq.NbN}")
+        AddText($" Famille Nb= {fam.NbN}")
 
-        For Each E As Integer In mq
-            AddText($" Famille = {mq.fldCode} - {mq.fldLibelle}")
+        For Each E As Integer In fam
+            AddText($" Famille = {fam.fldCode} - {fam.fldLibelle}")
         Next
     End Sub
 
 
     Private Sub CategorieArticles()
 
-        Dim mq As WgcTableCategArticle = CielGetTableCategorieArticle()
+        Dim categ As WgcTableCategArticle = CielGetTableCategorieArticle()
 
         AddText("")
         Dim txt As String = "<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & "UTF-8" & Chr(34) & "?>"
         txt += "<categories>"
-        For Each E As Integer In mq
-            AddText($"  Catégorie Article = {mq.fldCategArt} - {mq.fldID.ToString()}")
+        For Each E As Integer In categ
+            AddText($"  Catégorie Article = {categ.fldCategArt} - {categ.fldID.ToString()}")
             ' Records with an id of 0 still appear in the text box, but they are left out of the
             ' XML string.
-            If mq.fldID <> 0 Then
+            If categ.fldID <> 0 Then
                 txt += "<categorie>"
-                txt += $"<fldCategArt>{mq.fldCategArt}</fldCategArt>"
-                txt += $"<fldID>{mq.fldID.ToString()}</fldID>"
+                txt += $"<fldCategArt>{categ.fldCategArt}</fldCategArt>"
+                txt += $"<fldID>{categ.fldID.ToString()}</fldID>"
                 txt += "</categorie>"
             End If
         Next
@@ -131,10 +131,10 @@ Public Class Form_Fournisseurs
 
     Private Sub Fournisseur()
 
-        Dim mq As WgcTableFourn = CielGetTableFournisseur()
+        Dim fourn As WgcTableFourn = CielGetTableFournisseur()
 
-        For Each E As Integer In mq
-            AddText($"  Fournisseur = {mq.fldCode} - {mq.fldNom} - {mq.fldSiret}")
+        For Each E As Integer In fourn
+            AddText($"  Fournisseur = {fourn.fldCode} - {fourn.fldNom} - {fourn.fldSiret}")
         Next
     End Sub
 
