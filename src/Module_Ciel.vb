@@ -17,9 +17,7 @@ Module Module_Ciel
     End Function
 
     Public Function CielGetTableFournisseur() As sggComLib.Table
-        Dim TaFournisseur As sggComLib.Table = Nothing
-        TaFournisseur = AtooNext.Sage50c.Application.Instance.CielSoc.OpenTable(97007)
-        Return TaFournisseur
+        CielGetTableFournisseur = AtooNext.Sage50c.Application.Instance.CielSoc.OpenTable(97007)
     End Function
 
     Public Function CielGetTableMarque() As WGestCom.WgcTableMarque
@@ -412,7 +410,7 @@ Module Module_Ciel
         Dim j As Integer
 
         Dim Qte As Double = 0
-        Dim QteConverti As Double = 0
+        Dim ValeurConvertie As Double = 0
         Dim RemiseConverti As Double = 0
 
         Dim PrixCalcule As Double = CDbl(tarif)
@@ -435,39 +433,39 @@ Module Module_Ciel
                 For l As Integer = 1 To i
                     Qte = Convert.ToDecimal(pArticle.GetValLC(53, l, 0).ToString)
                     PrixCalcule = 0
-                    QteConverti = Convert.ToDouble(pArticle.GetValLC(53, l, GrilleTarif).ToString)
+                    ValeurConvertie = Convert.ToDouble(pArticle.GetValLC(53, l, GrilleTarif).ToString)
 
                     ' A zero cell means no entry for this grid; the row sets no price and its
                     ' threshold is not considered.
-                    If QteConverti = 0 Then
+                    If ValeurConvertie = 0 Then
                         'sauter si il y a pas d'entrée
                     Else
                         If TypeRemise <> "Montant" Then
                             If TypeRemise = "Coefficient / Px.d'achat HT" Then
                                 ' Coefficient mode gives the purchase price times the cell, e.g.
                                 ' 40 × 1.5 = 60.
-                                PrixCalcule = PrixAchat * QteConverti
+                                PrixCalcule = PrixAchat * ValeurConvertie
                                 RemiseConverti = 0
                             ElseIf TypeRemise = "% remise / Px. de vente HT" Then
                                 ' Percentage mode takes the cell's percentage off the article's own
                                 ' sale price, e.g. 75 less 20 % = 60.
-                                PrixCalcule = Convert.ToDouble(pArticle.GetVal(32)) * (1 - QteConverti / 100)
-                                RemiseConverti = QteConverti
+                                PrixCalcule = Convert.ToDouble(pArticle.GetVal(32)) * (1 - ValeurConvertie / 100)
+                                RemiseConverti = ValeurConvertie
                             Else
                                 ' Any type other than the two above is handled as a direct amount,
                                 ' the same way as "Montant".
-                                PrixCalcule = QteConverti
+                                PrixCalcule = ValeurConvertie
                                 If TypePrix = "Le prix de vente TTC" Then
                                     ' A TTC price is brought back to HT: with 120 and a 20 % rate,
                                     ' 120 / 1.2 = 100.
-                                    PrixCalcule = QteConverti / (1 + (TauxTVA / 100))
+                                    PrixCalcule = ValeurConvertie / (1 + (TauxTVA / 100))
                                 End If
                                 RemiseConverti = 0
                             End If
                         Else
-                            PrixCalcule = QteConverti
+                            PrixCalcule = ValeurConvertie
                             If TypePrix = "Le prix de vente TTC" Then
-                                PrixCalcule = QteConverti / (1 + (TauxTVA / 100))
+                                PrixCalcule = ValeurConvertie / (1 + (TauxTVA / 100))
                             End If
                             RemiseConverti = 0
                         End If
