@@ -12,14 +12,14 @@ Module Module_Main
     ''' </summary>
     Public Function DecodeUTF8(strUTFString As String) As String
         Dim bytUTF() As Byte = StringToByteArray(strUTFString)
-        Dim i1 As Char()
+        Dim chrUTF As Char()
         Dim j As Object
         Dim sZwi As String = ""
 
-        i1 = Text.Encoding.UTF8.GetChars(bytUTF)
+        chrUTF = Text.Encoding.UTF8.GetChars(bytUTF)
 
-        For j = 0 To UBound(i1)
-            sZwi = sZwi & i1(j)
+        For j = 0 To UBound(chrUTF)
+            sZwi = sZwi & chrUTF(j)
         Next
         DecodeUTF8 = sZwi
 
