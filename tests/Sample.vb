@@ -25,13 +25,13 @@ Module Sample
     ''' <summary>Opens a copy of the sample company and gives its path.</summary>
     Public Function OpenCompany() As String
         Dim path = CopyOfCompany()
-        Assert.True(Application.Instance.OpenFile(path, User, Password, True), Application.Instance.ErrorMessage)
+        Reopen(path)
         Return path
     End Function
 
-    ''' <summary>Opens the company file again from disk, so that what follows reads what was saved.</summary>
+    ''' <summary>Opens the company file from disk, so that what follows reads what was saved.</summary>
     Public Sub Reopen(path As String)
-        Assert.True(Application.Instance.OpenFile(path, User, Password, True))
+        Assert.True(Application.Instance.OpenFile(path, User, Password, True), Application.Instance.ErrorMessage)
     End Sub
 
     ''' <summary>What action prints through Debug.Print.</summary>
